@@ -35,9 +35,7 @@ Public Class Form1
             pv = "Windows 10"
         End If
 
-        ' This reports the process's bitness, not the OS's, so a 32-bit process on 64-bit Windows
-        ' shows x86.
-        If (IntPtr.Size = 8) Then
+        If (Environment.Is64BitOperatingSystem) Then
             v32 = " x64"
         Else
             v32 = " x86"
@@ -63,8 +61,7 @@ Public Class Form1
             Dim n As String
             n = "ABCDEFGHIJKLMNOPQRSTUVWXYZ0123456789"
             For i = 1 To 8
-                ' Only the first 16 characters, A to P, can be picked.
-                Dim g As Integer = rnd.Next(0, 16)
+                Dim g As Integer = rnd.Next(0, n.Length)
                 str.Append(n.Substring(g, 1))
             Next
         End If
