@@ -4,7 +4,6 @@ Namespace My
         
         <Global.System.Diagnostics.DebuggerStepThroughAttribute()>  _
         Public Sub New()
-            MyBase.New()
             Me.SaveMySettingsOnExit = True
         End Sub
         
