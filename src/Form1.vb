@@ -137,6 +137,11 @@ Public Class Form1
     End Sub
 
     Private Sub BackgroundWorker1_RunWorkerCompleted(sender As Object, e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles BackgroundWorker1.RunWorkerCompleted
+        If e.Error IsNot Nothing Then
+            MessageBox.Show(e.Error.Message, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            Application.Exit()
+            Return
+        End If
         Dim Info As New ProcessStartInfo
         Info.WorkingDirectory = My.Computer.FileSystem.CurrentDirectory
         ' If the elevation prompt is declined, Start throws, the message below is shown, and the

@@ -11,19 +11,16 @@ Public Class Form1Tests
         Assert.EndsWith(If(Environment.Is64BitOperatingSystem, " x64", " x86"), label)
     End Sub
 
-    <Fact>
-    Public Sub RefreshIconsWritesTheScriptAndReportsTheRefusedStart()
-        Dim folder = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())
-        Directory.CreateDirectory(folder)
+    Private Function ClickRefreshIcons(folder As String) As List(Of String)
         Dim oldFolder = Environment.CurrentDirectory
         Environment.CurrentDirectory = folder
         Environment.SetEnvironmentVariable("SystemDrive", "Q:")
         Dim form As New Form1
-        Dim captions As New List(Of String)
+        Dim dialogs As New List(Of String)
         Dim closer As New Timer With {.Interval = 200}
         AddHandler closer.Tick, Sub()
                                     For Each open In Application.OpenForms.OfType(Of Form).Where(Function(f) f IsNot form).ToList()
-                                        captions.Add(open.Text)
+                                        dialogs.Add(open.Text & ": " & open.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(open))
                                         open.Close()
                                     Next
                                 End Sub
@@ -35,6 +32,14 @@ Public Class Form1Tests
             closer.Dispose()
             Environment.CurrentDirectory = oldFolder
         End Try
+        Return dialogs
+    End Function
+
+    <Fact>
+    Public Sub RefreshIconsWritesTheScriptAndReportsTheRefusedStart()
+        Dim folder = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())
+        Directory.CreateDirectory(folder)
+        Dim dialogs = ClickRefreshIcons(folder)
         Dim scripts = Directory.GetFiles(folder, "*.bat")
         Dim text = File.ReadAllText(scripts(0))
         Directory.Delete(folder, True)
@@ -44,7 +49,12 @@ Public Class Form1Tests
         Assert.Contains("set thumbcache=Q:\Users\%username%\", text)
         Assert.StartsWith(vbNewLine & "taskkill /f /im explorer.exe", text)
         Assert.EndsWith("DEL ""%~f0""", text)
-        Assert.Equal({"Error"}, captions)
+        Assert.Equal({"Error: Administrator privilege denied."}, dialogs)
+
+        ' A folder where the script cannot be written: the write error is shown instead.
+        dialogs = ClickRefreshIcons("/proc")
+        Assert.Single(dialogs)
+        Assert.Matches("^Error: .*\.bat", dialogs(0))
     End Sub
 
     <Fact>
