@@ -2,7 +2,7 @@ Imports System.IO
 
 Public Class Form1
     Dim winDir As String = System.Environment.GetEnvironmentVariable("windir")
-    Dim SystemDir As String = System.Environment.GetEnvironmentVariable("SystemDrive")
+    Dim SystemDrive As String = System.Environment.GetEnvironmentVariable("SystemDrive")
     Dim batfile As String = Nothing
 
     Private Sub Form1_Load(sender As Object, e As EventArgs) Handles MyBase.Load
@@ -21,7 +21,7 @@ Public Class Form1
         Dim v As Integer = Environment.OSVersion.Version.Major
         Dim m As Integer = Environment.OSVersion.Version.Minor
         Dim pv As String = Nothing
-        Dim v32 As String
+        Dim bitness As String
 
         If (v = 6 And m = 1) Then
             pv = "Windows 7"
@@ -36,20 +36,20 @@ Public Class Form1
         End If
 
         If (Environment.Is64BitOperatingSystem) Then
-            v32 = " x64"
+            bitness = " x64"
         Else
-            v32 = " x86"
+            bitness = " x86"
         End If
 
-        Return pv & v32
+        Return pv & bitness
     End Function
     Function rand() As String
         Dim rnd As New Random
         Dim str As New System.Text.StringBuilder
         ' Next(1, 11) returns 1 to 10, so the digit-only name is used six times in ten.
-        Dim add As Boolean = rnd.Next(1, 11) < 7
+        Dim digitsOnly As Boolean = rnd.Next(1, 11) < 7
 
-        If add Then
+        If digitsOnly Then
             Dim n As String
             ' The format pads to six digits, for example 42 becomes "000042".
             n = rnd.Next(1, 1000000).ToString("000000")
@@ -108,11 +108,11 @@ Public Class Form1
         writer.Write("del thumbcache_*.db")
         writer.Write(vbNewLine)
 
-        ' SystemDir is filled in now, while %username% is expanded by cmd when the script runs.
-        writer.Write("set thumbcache=" & SystemDir & "\Users\%username%\AppData\Local\Microsoft\Windows\Explorer\*.db*")
+        ' SystemDrive is filled in now, while %username% is expanded by cmd when the script runs.
+        writer.Write("set thumbcache=" & SystemDrive & "\Users\%username%\AppData\Local\Microsoft\Windows\Explorer\*.db*")
         writer.Write(vbNewLine)
         ' /d y answers TAKEOWN's prompts, so the hidden window cannot hang waiting for input.
-        writer.Write("TAKEOWN /f """ & SystemDir & "\Users\%username%\AppData\Local\Microsoft\Windows\Explorer"" /r /d y && ICACLS """ & SystemDir & "\Users\%username%\AppData\Local\Microsoft\Windows\Explorer"" /grant:r ""%username%"":F /T && ICACLS """ & SystemDir & "\Users\%username%\AppData\Local\Microsoft\Windows\Explorer"" /grant:r ""administrators"":F /T")
+        writer.Write("TAKEOWN /f """ & SystemDrive & "\Users\%username%\AppData\Local\Microsoft\Windows\Explorer"" /r /d y && ICACLS """ & SystemDrive & "\Users\%username%\AppData\Local\Microsoft\Windows\Explorer"" /grant:r ""%username%"":F /T && ICACLS """ & SystemDrive & "\Users\%username%\AppData\Local\Microsoft\Windows\Explorer"" /grant:r ""administrators"":F /T")
         writer.Write(vbNewLine)
         writer.Write("del ""%thumbcache%""/A")
         writer.Write(vbNewLine)
